@@ -1,4 +1,4 @@
-Imports NorthernApex.Logger
+Imports RenleTro.Logger
 
 ''' <summary>
 ''' Holds the shared diagnostic switches and log clearing; all members are module-level, so every

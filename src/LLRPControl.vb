@@ -1,10 +1,10 @@
-Imports NorthernApex.RFID.EPCglobal.LLRP 'Classes that will access the RFID Hardware
-Imports NorthernApex.RFID.EPCglobal 'Classes in the general RFID namespace
-Imports NorthernApex.RFID.EPCglobal.TDS
-Imports NorthernApex.RFID.Impinj.LLRP 'Classes that facilitate interaction with Impinj RFID Readers
-Imports NorthernApex.Logger
-Imports NorthernApex.Utility
-Imports Utility = NorthernApex.Utility
+Imports RenleTro.RFID.EPCglobal.LLRP 'Classes that will access the RFID Hardware
+Imports RenleTro.RFID.EPCglobal 'Classes in the general RFID namespace
+Imports RenleTro.RFID.EPCglobal.TDS
+Imports RenleTro.RFID.Impinj.LLRP 'Classes that facilitate interaction with Impinj RFID Readers
+Imports RenleTro.Logger
+Imports RenleTro.Utility
+Imports Utility = RenleTro.Utility
 Imports CabineTRACK.Spaces2020.TagStructure
 
 ''' <summary>
@@ -14,7 +14,7 @@ Imports CabineTRACK.Spaces2020.TagStructure
 ''' </summary>
 Public Class LLRPControl
 
-    Inherits NorthernApex.Threading.ThreadManager
+    Inherits RenleTro.Threading.ThreadManager
 
     ''' <summary>
     ''' Runs once for the type, before any instance exists. The DirectCast calls to Impinj parameter
@@ -22,8 +22,8 @@ Public Class LLRPControl
     ''' being registered when messages are decoded.
     ''' </summary>
     Shared Sub New()
-        NorthernApex.RFID.Impinj.LLRP.ParameterFactory.Register()
-        NorthernApex.RFID.Impinj.LLRP.MessageFactory.Register()
+        RenleTro.RFID.Impinj.LLRP.ParameterFactory.Register()
+        RenleTro.RFID.Impinj.LLRP.MessageFactory.Register()
     End Sub
 
 #Region "--- State Change ---"
@@ -74,6 +74,7 @@ Public Class LLRPControl
         Stopped
 
         Faulted
+        Failed
 
     End Enum
 
@@ -523,6 +524,14 @@ Public Class LLRPControl
             Me.New(Tag, Ant, RSSI, SerializedTID, Nothing)
         End Sub
 
+        Public Sub New(Tag As EPCMemory, Ant As Integer, RSSI As SByte, SerializedTID As ArrayList, UserMemory As ArrayList)
+            EPCTag = EPCEncodingFactory.Create(Tag)
+            Antenna = Ant
+            Me.RSSI = RSSI
+            Me.SerializedTID = SerializedTID
+            Me.UserMemory = UserMemory
+        End Sub
+
         Public ReadOnly Property SerializedTIDString As String
             Get
                 If SerializedTID Is Nothing OrElse SerializedTID.Count = 0 Then
@@ -671,6 +680,29 @@ Public Class LLRPControl
 
     End Class
 
+#End Region
+
+#Region "--- Constructor ---"
+    ''' <summary>
+    ''' Keeps the reader address and creates what the control uses. Start connects, on the worker thread.
+    ''' </summary>
+    Public Sub New(IPAddress As String)
+        mIPAddress = IPAddress
+        mWakeupInterval = DEFAULT_WAKEUP_INTERVAL_MS
+        mCommandQueue = New Utility.BlockingQueue(Of CtrlEvent)
+        mTagEventQueue = New Utility.BlockingQueue(Of List(Of TagReportData))
+        mAntennaConfig = New SortedList(Of Integer, AntennaConfig)
+        mAntennaControlList = New SortedList(Of Integer, AntennaControl)
+        mConfig = New RFIDMode
+        mTxPowerList = New TransmitPowerTable
+        mRxSensitivityList = New ReceiveSensitivityTable
+        mRdrCap = New ReaderCapabilities
+        mSpecManager = New AccessSpecManager
+        mInveAwaitCollectEvent = New Threading.AutoResetEvent(False)
+        mReadTagStopped = New Threading.AutoResetEvent(False)
+        mWriteTagStopped = New Threading.AutoResetEvent(False)
+        mKillTagStopped = New Threading.AutoResetEvent(False)
+    End Sub
 #End Region
 
 #Region "--- LLRPControl Properties ---"
@@ -3008,6 +3040,7 @@ Public Class LLRPControl
                             AppLogger.LogMsg(LogLevel.Info, "LLRPControl: HandleVerifyTag - Did not get the same tag")
                             RaiseEvent RFIDEvent(Me, CtrlEventId.EventVerifyFailed, False, "Failed Verification - No Match with the Tag being written")
                         End If
+                        HandleProductTags(TagList)
 
                         ' Regardless of the outcome, stop the Tag Reading process and move to the IDLE state.
                         mCommandQueue.Enqueue(New CtrlEvent(CtrlEventId.ReadTagStop))

@@ -3,7 +3,7 @@ Imports System.Text
 Imports LogicNP.CryptoLicensing
 Imports System.Xml
 Imports System.IO
-Imports NorthernApex
+Imports RenleTro
 
 ''' <summary>
 ''' All state is shared. SetKeys must run before CheckLicense, GetLicenseFailure or
@@ -167,7 +167,7 @@ Public Class ReaderCryptoLicense
     Public Overrides Function GetLocalMachineCode() As Byte()
         Dim locM As Byte() = Nothing
 
-        Dim m As String = String.Format("{{0}}{{0}}{{1}}", key2, key1)
+        Dim m As String = String.Format("{0}{0}{1}", key2, key1)
 
         If Not (String.IsNullOrWhiteSpace(m)) Then
             locM = System.Text.Encoding.UTF8.GetBytes(m)

@@ -7,7 +7,7 @@ Imports RenleTro.ApplicationBase
 Imports RenleTro.Text
 Imports RenleTro.Spaces2020.Core
 Imports RenleTro.RFID.EPCglobal.TDS
-Imports DrabeVia.Spaces2020.TagStructure
+Imports CabineTRACK.Spaces2020.TagStructure
 Public Class frmMain
 
 #Region "Enum"
@@ -319,7 +319,7 @@ Public Class frmMain
             Using frmPwd As New frmEnterPassword
                 If frmPwd.ShowDialog = DialogResult.OK Then
 
-                    If Security.EncryptStringSHA256(frmPwd.Password) = EncryptedValidPassword Then
+                    If Security.EncryptStringHMACSHA256AsBase64(frmPwd.Password, "<HMAC_KEY>") = EncryptedValidPassword Then
                         pwdOK = True
                     Else
                         MessageBox.Show("The password you entered is invalid." & vbCrLf & _

@@ -77,12 +77,12 @@ Public Class frmOptions
         ' open. SaveData handles its own errors, so OK is still returned when the save fails.
         If ValidateData() Then
             SaveData()
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
     End Sub
 
     Public Sub mValidator_MovingFocusToControl(ByVal Ctrl As Control)
