@@ -441,7 +441,7 @@ Public Class LLRPControl
                 If SerializedTID Is Nothing OrElse SerializedTID.Count = 0 Then
                     Return Nothing
                 Else
-                    Dim TID = Utility.ArrayEx.AsString(Of UShort)(SerializedTID.ToArray, "X2", "")
+                    Dim TID = Utility.ArrayEx.AsString(Of UShort)(SerializedTID.ToArray, "X4", "")
                     Return TID
                 End If
             End Get

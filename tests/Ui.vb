@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Lets a test answer the modal dialogs that the code under test opens: a timer on the UI thread hands each new
 ''' modal form to the handler once.
@@ -15,6 +17,17 @@ Friend Module Ui
             Body()
         End Using
     End Sub
+
+    ''' <summary>Pumps the UI thread's messages until the condition holds or the time is up.</summary>
+    Public Function WaitFor(Condition As Func(Of Boolean), Seconds As Double) As Boolean
+        Dim Deadline = Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Now > Deadline Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
 
     ''' <summary>Records the dialog's title and text, then closes it.</summary>
     Public Sub Dismiss(F As Form, Seen As List(Of String))
