@@ -79,7 +79,7 @@ Namespace RenleTro
         End Sub
 
         ''' <summary>Types one key ("Shift", "Back", or a character) into the target control.</summary>
-        Public Sub PressKey(ByVal key As String)
+        Private Sub PressKey(ByVal key As String)
             If key = "Shift" Then
                 mShift = Not mShift
                 If mKeyboard IsNot Nothing Then
