@@ -37,7 +37,7 @@ Namespace RenleTro.Threading
             mThread.Start()
         End Sub
 
-        Public Sub Shutdown()
+        Public Overridable Sub Shutdown()
             mShutdownEvent.Set()
         End Sub
 

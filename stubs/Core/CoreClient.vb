@@ -4,7 +4,6 @@
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Text
-Imports System.Threading
 
 Namespace RenleTro.Spaces2020.Core
 
@@ -70,6 +69,8 @@ Namespace RenleTro.Spaces2020.Core
     ''' Keeps a connection to the Core at "host:port" on a thread of its own, reconnecting every few seconds until Shutdown.
     ''' </summary>
     Public Class CoreClientControl
+        Inherits RenleTro.Threading.ThreadManager
+
         Public Delegate Sub ConnectionStatusChangedDelegate(sender As Object, IsConnected As Boolean)
         Public Delegate Sub AuthenticationChangedDelegate(sender As Object, response As CoreAuthResponse)
 
@@ -79,9 +80,7 @@ Namespace RenleTro.Spaces2020.Core
         Private Const RetryMs As Integer = 5000
         Private ReadOnly mEndPoint As String
         Private ReadOnly mKey As String
-        Private ReadOnly mStop As New ManualResetEvent(False)
         Private ReadOnly mLock As New Object
-        Private mThread As Thread
         Private mClient As TcpClient
         Private mWriter As StreamWriter
 
@@ -90,30 +89,14 @@ Namespace RenleTro.Spaces2020.Core
             mKey = activationKey
         End Sub
 
-        Public ReadOnly Property IsRunning As Boolean
-            Get
-                Return mThread IsNot Nothing AndAlso Not mStop.WaitOne(0)
-            End Get
-        End Property
-
         Public Function IsConnected(reason As String) As Boolean
             Return mWriter IsNot Nothing
         End Function
 
-        Public Sub Start()
-            If mThread IsNot Nothing Then Return
-            mThread = New Thread(AddressOf Run) With {.IsBackground = True, .Name = "CoreClient"}
-            mThread.Start()
-        End Sub
-
-        Public Sub Shutdown()
-            mStop.Set()
+        ''' <summary>Also closes the connection, so that the thread's blocking read ends at once.</summary>
+        Public Overrides Sub Shutdown()
+            MyBase.Shutdown()
             Disconnect()
-        End Sub
-
-        Public Sub ShutdownWithWait(ms As Integer)
-            Shutdown()
-            If mThread IsNot Nothing Then mThread.Join(ms)
         End Sub
 
         Public Sub LogObservation(o As Observation)
@@ -123,14 +106,14 @@ Namespace RenleTro.Spaces2020.Core
             End SyncLock
         End Sub
 
-        Private Sub Run()
+        Protected Overrides Sub ThreadMain()
             Do
                 Dim msg As String = "Connection to the Core closed"
                 Dim refused As Boolean = False
                 Try
                     Dim client As New TcpClient()
                     SyncLock mLock
-                        If mStop.WaitOne(0) Then Return
+                        If ShutdownEvent.WaitOne(0) Then Return
                         mClient = client
                     End SyncLock
                     Dim i As Integer = mEndPoint.LastIndexOf(":"c)
@@ -156,10 +139,10 @@ Namespace RenleTro.Spaces2020.Core
                 End Try
 
                 Disconnect()
-                If mStop.WaitOne(0) Then Return
+                If ShutdownEvent.WaitOne(0) Then Return
                 RaiseEvent ConnectionStatusChanged(Me, False)
                 If Not refused Then RaiseEvent AuthenticationChanged(Me, New CoreAuthResponse(ErrorCode.ConnectionFailed, msg))
-            Loop Until mStop.WaitOne(RetryMs)
+            Loop Until ShutdownEvent.WaitOne(RetryMs)
         End Sub
 
         Private Shared Function ParseAuth(line As String) As CoreAuthResponse
