@@ -30,7 +30,7 @@ Public Class LLRPControl
     ''' <summary>
     ''' A queued command for the worker. The type of Data depends on EventId: InventoryFilterType
     ''' for ReadTagStart, WriteTagRequest for WriteTagStart, ReadTagRequest for ReadTag, a message
-    ''' String for TagWriteFailed and an EPCEncoding for TagWritten.
+    ''' String for TagWriteFailed and a TagActivity for TagWritten.
     ''' </summary>
     Class CtrlEvent
         Public EventId As CtrlEventId
@@ -473,7 +473,7 @@ Public Class LLRPControl
                         RetVal &= "TID=" & SerializedTIDString & ","
                     End If
                     If Not UserMem Is Nothing Then
-                        Dim sUserMem As String = Utility.ArrayEx.AsString(Of UShort)(UserMem.ToArray(GetType(UShort)), "X2", "")
+                        Dim sUserMem As String = Utility.ArrayEx.AsString(Of UShort)(UserMem.ToArray(GetType(UShort)), "X4", "")
                         RetVal &= "USER=" & sUserMem & ","
                     End If
                 End If
@@ -537,7 +537,7 @@ Public Class LLRPControl
                 If SerializedTID Is Nothing OrElse SerializedTID.Count = 0 Then
                     Return Nothing
                 Else
-                    Dim TID = Utility.ArrayEx.AsString(Of UShort)(SerializedTID.ToArray(GetType(UShort)), "X2", "")
+                    Dim TID = Utility.ArrayEx.AsString(Of UShort)(SerializedTID.ToArray(GetType(UShort)), "X4", "")
                     Return TID
                 End If
             End Get
@@ -548,7 +548,7 @@ Public Class LLRPControl
                 If UserMemory Is Nothing OrElse UserMemory.Count = 0 Then
                     Return Nothing
                 Else
-                    Return Utility.ArrayEx.AsString(Of UShort)(UserMemory.ToArray(GetType(UShort)), "X2", "")
+                    Return Utility.ArrayEx.AsString(Of UShort)(UserMemory.ToArray(GetType(UShort)), "X4", "")
                 End If
             End Get
         End Property
@@ -1308,7 +1308,9 @@ Public Class LLRPControl
                 WriteStarted = HandleWriteTagRequest(DirectCast(c.Data, WriteTagRequest))
                 AppLogger.LogMsg(LogLevel.Info, "RFIDControl: WriteTagStart - Result {0}", WriteStarted.ToString)
 
-                RaiseEvent RFIDEvent(Me, CtrlEventId.WriteTagStart, True, "Failed - To Write Tag Value")
+                If Not WriteStarted Then
+                    RaiseEvent RFIDEvent(Me, CtrlEventId.WriteTagStart, False, "Failed - To Write Tag Value")
+                End If
 
             Case CtrlEventId.WriteTagStop
                 AppLogger.LogMsg(LogLevel.Info, "RFIDControl::WriteTagStop - HandleEvent - Stop Write Event")
@@ -1633,7 +1635,6 @@ Public Class LLRPControl
         Else
 
             ' Error
-            errMsg = DirectCast(result, ERROR_MESSAGE)
             If (errMsg IsNot Nothing) Then
                 AppLogger.LogMsg(LogLevel.Warn, "Failed to enable Impinj Extensions: {0} {1} {2}", CUShort(errMsg.LLRPStatus.StatusCode), errMsg.LLRPStatus.StatusCode.ToString(), errMsg.LLRPStatus.ErrorDescription)
             Else
@@ -2742,7 +2743,7 @@ Public Class LLRPControl
                             AppLogger.LogMsg(LogLevel.Info, "LLRPControl: HandleTagEvent - WritingTag: WriteResult Is Nothing: ")
                         Else
                             AppLogger.LogMsg(LogLevel.Info, "LLRPControl: HandleTagList - RewriteTag")
-                            HandleWriteTagResponse(EPCEncodingFactory.Create(TagEncoding), WriteResult)
+                            HandleWriteTagResponse(New TagActivity(TagEncoding, TagAntennaId, TagRssi, TIDWords, WriteResult), WriteResult)
                         End If
 
                 End Select
@@ -2865,14 +2866,14 @@ Public Class LLRPControl
     End Function
 
     ''' <summary>
-    ''' Needs mROSpec to have been built by an earlier handler. The return value is the delete
+    ''' Before any spec has been built there is none to disable. The return value is the delete
     ''' result alone.
     ''' </summary>
     Protected Function HandleDisableROSpec() As Boolean
         AppLogger.LogMsg(LogLevel.Info, "HandleDisableROSpec")
 
         ' Stop the current spec and remove all specs
-        mLLRPComm.DisableROSpec(mROSpec.ROSpecID)
+        If mROSpec IsNot Nothing Then mLLRPComm.DisableROSpec(mROSpec.ROSpecID)
 
         Return DeleteAllSpecs()
     End Function
@@ -2991,14 +2992,14 @@ Public Class LLRPControl
         End If
     End Sub
 
-    Protected Sub HandleWriteTagResponse(EPCTag As EPCEncoding, WriteResult As C1G2WriteOpSpecResult)
+    Protected Sub HandleWriteTagResponse(WrittenTag As TagActivity, WriteResult As C1G2WriteOpSpecResult)
         AppLogger.LogMsg(LogLevel.Info, "RFIDControl:: HandleWriteTagResponse - {0}", WriteResult.Result.ToString)
 
         ' The outcome goes through the command queue, so the stop and the WriteDataResponse event
         ' happen in the next command drain, after this report list is finished.
         If WriteResult.Result = C1G2WriteResultType.Success Then
             ' tell the command queue that the tag has been written.
-            mCommandQueue.Enqueue(New CtrlEvent(CtrlEventId.TagWritten, EPCTag))
+            mCommandQueue.Enqueue(New CtrlEvent(CtrlEventId.TagWritten, WrittenTag))
         Else
             ' tell the command queue that the write has failed.
             mCommandQueue.Enqueue(New CtrlEvent(CtrlEventId.TagWriteFailed, WriteResult.Result.ToString))

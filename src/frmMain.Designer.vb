@@ -154,10 +154,10 @@ Partial Class frmMain
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 19.35484!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.12903!))
         Me.TableLayoutPanel5.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 16.12903!))
-        Me.TableLayoutPanel5.Controls.Add(Me.picCoreStatus, 3, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.picCoreStatus, 1, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.Label4, 0, 0)
         Me.TableLayoutPanel5.Controls.Add(Me.Label28, 2, 0)
-        Me.TableLayoutPanel5.Controls.Add(Me.picRFIDStatus, 1, 0)
+        Me.TableLayoutPanel5.Controls.Add(Me.picRFIDStatus, 3, 0)
         Me.TableLayoutPanel5.Location = New System.Drawing.Point(171, 614)
         Me.TableLayoutPanel5.Name = "TableLayoutPanel5"
         Me.TableLayoutPanel5.RowCount = 1

@@ -215,7 +215,7 @@ Public Class frmMain
                     tmrResetApp.Enabled = True
 
                 Case SysState.ResetApp
-                    If mRFIDCtrl.IsConnected And mRFIDCtrl.IsIdle Then
+                    If mRFIDCtrl.IsConnected And mRFIDCtrl.IsIdle And mCoreClient_IsAuthenticated Then
                         lblCurrentState.BackColor = Color.LimeGreen
                         lblCurrentState.Text = "Waiting"
                     End If
@@ -655,7 +655,7 @@ Public Class frmMain
                 End If
 
                 LogMsg(LogLevel.Trace, "Processing Tag Observed while state {0} with ({1}) tags.First tag is:{2}",
-                        mCurrentSysState.ToString, tags.Count.ToString, tags(0).EPCTag.GetHexStringFull)
+                        mCurrentSysState.ToString, tags.Count.ToString, If(tags.Count > 0, tags(0).EPCTag.GetHexStringFull, Nothing))
 
                 If tags.Count > 0 Then
 
@@ -767,6 +767,9 @@ Public Class frmMain
 
 
         If mCoreClient IsNot Nothing Then
+            RemoveHandler mCoreClient.ConnectionStatusChanged, AddressOf mCoreClient_ConnectionStatusChanged
+            RemoveHandler mCoreClient.AuthenticationChanged, AddressOf mCoreClient_AuthenticationChanged
+            RemoveHandler CoreCallbackHandler.TagInitializationEvent, AddressOf mCoreCallbackHandler_TagInitEvent
             mCoreClient.Shutdown()
             System.Threading.Thread.Sleep(500)
             mCoreClient = Nothing

@@ -17,7 +17,9 @@ Public Class ReaderTests
     Private ReadOnly mCtrl As LLRPControl
     Private ReadOnly mMessages As New ConcurrentQueue(Of String)
     Private ReadOnly mObserved As New ConcurrentQueue(Of LLRPControl.TagActivity)
+    Private ReadOnly mStates As New ConcurrentQueue(Of LLRPControl.CtrlState)
     Private mWritten As Boolean?
+    Private mWrittenTag As LLRPControl.TagActivity
 
     Public Sub New()
         CabineTrk128Factory.Register()
@@ -25,7 +27,11 @@ Public Class ReaderTests
         mCtrl = New LLRPControl("127.0.0.1:" & mReader.Port)
         AddHandler mCtrl.ConnectionStatusChanged, Sub(Connected) If Connected Then mCtrl.SetAntennaConfiguration(1, True, 30, -70)
         AddHandler mCtrl.TagsObserved, Sub(s, Tags, State) Array.ForEach(Tags.ToArray(), Sub(t) mObserved.Enqueue(t))
-        AddHandler mCtrl.WriteDataResponse, Sub(s, Ok, Tag, Msg) mWritten = Ok
+        AddHandler mCtrl.WriteDataResponse, Sub(s, Ok, Tag, Msg)
+                                                mWrittenTag = Tag
+                                                mWritten = Ok
+                                            End Sub
+        AddHandler mCtrl.StatusChange, Sub(s, State) mStates.Enqueue(State)
         AddHandler mCtrl.RFIDEvent, Sub(s, Id, Ok, Msg) mMessages.Enqueue(Msg)
         mCtrl.Start()
         Assert.True(WaitFor(Function() mCtrl.IsConnected AndAlso mCtrl.IsIdle, 10))
@@ -51,6 +57,8 @@ Public Class ReaderTests
 
     <Fact>
     Public Sub ContinuousRead_ReportsEachTidOnce_AndDisableReadGoesIdle()
+        ' A DisableRead before any read has started leaves the control idle and connected.
+        mCtrl.DisableRead()
         mReader.AddTag(TID1, EPC1)
         mReader.AddTag(TID2, EPC2)
         mCtrl.EnableRead()
@@ -59,6 +67,7 @@ Public Class ReaderTests
         Assert.Equal({TID1, TID2}, mObserved.Select(Function(t) t.SerializedTIDString).OrderBy(Function(t) t))
         mCtrl.DisableRead()
         Assert.True(WaitFor(Function() mCtrl.IsIdle, 5))
+        Assert.DoesNotContain(LLRPControl.CtrlState.Faulted, mStates)
     End Sub
 
     <Fact>
@@ -68,6 +77,8 @@ Public Class ReaderTests
         mCtrl.Start_2020_WriteTag(Tag)
         Assert.True(WaitFor(Function() mWritten.HasValue, 20))
         Assert.True(mWritten.Value)
+        Assert.Equal(TID1, mWrittenTag.SerializedTIDString)
+        Assert.DoesNotContain("Failed - To Write Tag Value", mMessages)
         Dim Held = mReader.Tags.Single()
         Assert.Equal(Tag.GetHexStringFull(), Held.PC.ToString("X4") & Held.EpcHex)
 

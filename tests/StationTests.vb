@@ -1,5 +1,6 @@
 Imports Initialization2020
 Imports CabineTRACK.Spaces2020.TagStructure
+Imports RenleTro.Spaces2020.Core
 
 ''' <summary>
 ''' The station's main window with the reader and Core stand-ins on this machine.
@@ -48,6 +49,9 @@ Public Class StationTests
         Assert.True(WaitFor(Function() Main.lblCurrentState.Text = "Waiting", 20))
         Assert.True(Main.SystemIsReady)
         Assert.Equal("RFID:Idle", Main.lblRFIDStatus.Text)
+        ' Each lamp stands right of its own caption.
+        Assert.Equal(Main.TableLayoutPanel5.GetColumn(Main.Label4) + 1, Main.TableLayoutPanel5.GetColumn(Main.picCoreStatus))
+        Assert.Equal(Main.TableLayoutPanel5.GetColumn(Main.Label28) + 1, Main.TableLayoutPanel5.GetColumn(Main.picRFIDStatus))
 
         Main.btnReWrite.PerformClick()
         Assert.Equal("No Valid Tag Data For Selected Product", Main.lblMessage.Text)
@@ -69,6 +73,19 @@ Public Class StationTests
         Main.btnReVerify.PerformClick()
         Assert.True(WaitFor(Function() Observations().Length = 2, 30))
 
+        ' The Core client's thread ends; the reader's next Idle starts a new client that takes the Core's requests,
+        ' and the window still listens to them once.
+        Dim Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static
+        Dim Field = GetType(frmMain).GetField("mCoreClient", Flags)
+        Dim Old = DirectCast(Field.GetValue(Main), CoreClientControl)
+        Old.ShutdownWithWait(5000)
+        Main.btnReVerify.PerformClick()
+        Assert.True(WaitFor(Function() Field.GetValue(Main) IsNot Old, 30))
+        Assert.True(WaitFor(Function() mCore.SendTagInit(43) = 1, 10))
+        Assert.True(WaitFor(Function() Observations().Length = 3, 30))
+        Dim Handlers = DirectCast(GetType(CoreCallbackHandler).GetField("TagInitializationEventEvent", Flags).GetValue(Nothing), [Delegate])
+        Assert.Single(Handlers.GetInvocationList(), Function(h) h.Target Is Main)
+
         mReader.AddTag(ReaderTests.TID2, ReaderTests.EPC2)
         Main.btnReWrite.PerformClick()
         Assert.True(WaitFor(Function() Main.lblMessage.Text.Contains("Multiple Tags in the coast."), 30))
@@ -89,6 +106,8 @@ Public Class StationTests
             Main.Show()
             Assert.True(WaitFor(Function() Main.lblCurrentState.Text = "System Fault", 20))
             Assert.False(Main.SystemIsReady)
+            ' The reset timer does not show a refused station as waiting.
+            Assert.False(WaitFor(Function() Main.lblCurrentState.Text = "Waiting", 9))
         End Using
     End Sub
 
