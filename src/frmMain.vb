@@ -565,7 +565,7 @@ Public Class frmMain
 
                 End If
 
-                mRFIDCtrl_isConnected = True
+                mRFIDCtrl_isConnected = connected
 
                 tmrFlash.Enabled = False
                 If RFIDCtrlState = LLRPControl.CtrlState.Idle Then
@@ -720,10 +720,13 @@ Public Class frmMain
                                             mCoreClient.LogObservation(o)
                                         End If
 
+                                    Else
+                                        ChangeSysStateTo(SysState.Failed)
                                     End If
 
                                 Catch x As Exception
-
+                                    LogMsg(LogLevel.Error, "Error verifying the observed tag.", x)
+                                    If mCurrentSysState = SysState.VerifyingTags Then ChangeSysStateTo(SysState.Failed)
                                 End Try
 
                             End If
