@@ -49,22 +49,22 @@ Partial Class frmOptions
         Me.tabGeneral = New System.Windows.Forms.TabPage
         Me.ckAnt4Enabled = New System.Windows.Forms.CheckBox
         Me.Label12 = New System.Windows.Forms.Label
-        Me.nudRxPwr4 = New System.Windows.Forms.NumericUpDown
+        Me.nudTxPwr4 = New System.Windows.Forms.NumericUpDown
         Me.nudRxSensitivty4 = New System.Windows.Forms.NumericUpDown
         Me.ckAnt3Enabled = New System.Windows.Forms.CheckBox
         Me.Label10 = New System.Windows.Forms.Label
-        Me.nudRxPwr3 = New System.Windows.Forms.NumericUpDown
+        Me.nudTxPwr3 = New System.Windows.Forms.NumericUpDown
         Me.nudRxSensitivty3 = New System.Windows.Forms.NumericUpDown
         Me.ckAnt2Enabled = New System.Windows.Forms.CheckBox
         Me.Label6 = New System.Windows.Forms.Label
-        Me.nudRxPwr2 = New System.Windows.Forms.NumericUpDown
+        Me.nudTxPwr2 = New System.Windows.Forms.NumericUpDown
         Me.nudRxSensitivty2 = New System.Windows.Forms.NumericUpDown
         Me.ckAnt1Enabled = New System.Windows.Forms.CheckBox
         Me.Label2 = New System.Windows.Forms.Label
         Me.nudMsgTimeOut = New System.Windows.Forms.NumericUpDown
         Me.Label8 = New System.Windows.Forms.Label
         Me.nudRFIDScanTimeOut = New System.Windows.Forms.NumericUpDown
-        Me.nudRxPwr1 = New System.Windows.Forms.NumericUpDown
+        Me.nudTxPwr1 = New System.Windows.Forms.NumericUpDown
         Me.nudRxSensitivty1 = New System.Windows.Forms.NumericUpDown
         Me.Label9 = New System.Windows.Forms.Label
         Me.Label11 = New System.Windows.Forms.Label
@@ -102,15 +102,15 @@ Partial Class frmOptions
         Me.Label15 = New System.Windows.Forms.Label
         Me.tbcPanels.SuspendLayout()
         Me.tabGeneral.SuspendLayout()
-        CType(Me.nudRxPwr4, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.nudTxPwr4, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudRxSensitivty4, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.nudRxPwr3, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.nudTxPwr3, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudRxSensitivty3, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.nudRxPwr2, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.nudTxPwr2, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudRxSensitivty2, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudMsgTimeOut, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudRFIDScanTimeOut, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.nudRxPwr1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.nudTxPwr1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.nudRxSensitivty1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tabComponets.SuspendLayout()
         Me.tabSecurity.SuspendLayout()
@@ -380,22 +380,22 @@ Partial Class frmOptions
         Me.tabGeneral.Controls.Add(Me.lblPlant)
         Me.tabGeneral.Controls.Add(Me.ckAnt4Enabled)
         Me.tabGeneral.Controls.Add(Me.Label12)
-        Me.tabGeneral.Controls.Add(Me.nudRxPwr4)
+        Me.tabGeneral.Controls.Add(Me.nudTxPwr4)
         Me.tabGeneral.Controls.Add(Me.nudRxSensitivty4)
         Me.tabGeneral.Controls.Add(Me.ckAnt3Enabled)
         Me.tabGeneral.Controls.Add(Me.Label10)
-        Me.tabGeneral.Controls.Add(Me.nudRxPwr3)
+        Me.tabGeneral.Controls.Add(Me.nudTxPwr3)
         Me.tabGeneral.Controls.Add(Me.nudRxSensitivty3)
         Me.tabGeneral.Controls.Add(Me.ckAnt2Enabled)
         Me.tabGeneral.Controls.Add(Me.Label6)
-        Me.tabGeneral.Controls.Add(Me.nudRxPwr2)
+        Me.tabGeneral.Controls.Add(Me.nudTxPwr2)
         Me.tabGeneral.Controls.Add(Me.nudRxSensitivty2)
         Me.tabGeneral.Controls.Add(Me.ckAnt1Enabled)
         Me.tabGeneral.Controls.Add(Me.Label2)
         Me.tabGeneral.Controls.Add(Me.nudMsgTimeOut)
         Me.tabGeneral.Controls.Add(Me.Label8)
         Me.tabGeneral.Controls.Add(Me.nudRFIDScanTimeOut)
-        Me.tabGeneral.Controls.Add(Me.nudRxPwr1)
+        Me.tabGeneral.Controls.Add(Me.nudTxPwr1)
         Me.tabGeneral.Controls.Add(Me.nudRxSensitivty1)
         Me.tabGeneral.Controls.Add(Me.Label9)
         Me.tabGeneral.Controls.Add(Me.Label11)
@@ -429,19 +429,19 @@ Partial Class frmOptions
         Me.Label12.TabIndex = 114
         Me.Label12.Text = "Antenna 4 "
         '
-        'nudRxPwr4
+        'nudTxPwr4
         '
-        Me.nudRxPwr4.DecimalPlaces = 1
-        Me.nudRxPwr4.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.nudRxPwr4.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
-        Me.nudRxPwr4.Location = New System.Drawing.Point(467, 279)
-        Me.nudRxPwr4.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
-        Me.nudRxPwr4.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
-        Me.nudRxPwr4.Name = "nudRxPwr4"
-        Me.nudRxPwr4.Size = New System.Drawing.Size(67, 29)
-        Me.nudRxPwr4.TabIndex = 113
-        Me.nudRxPwr4.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.nudRxPwr4.Value = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr4.DecimalPlaces = 1
+        Me.nudTxPwr4.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.nudTxPwr4.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
+        Me.nudTxPwr4.Location = New System.Drawing.Point(467, 279)
+        Me.nudTxPwr4.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
+        Me.nudTxPwr4.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr4.Name = "nudTxPwr4"
+        Me.nudTxPwr4.Size = New System.Drawing.Size(67, 29)
+        Me.nudTxPwr4.TabIndex = 113
+        Me.nudTxPwr4.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.nudTxPwr4.Value = New Decimal(New Integer() {12, 0, 0, 0})
         '
         'nudRxSensitivty4
         '
@@ -476,19 +476,19 @@ Partial Class frmOptions
         Me.Label10.TabIndex = 110
         Me.Label10.Text = "Antenna 3 "
         '
-        'nudRxPwr3
+        'nudTxPwr3
         '
-        Me.nudRxPwr3.DecimalPlaces = 1
-        Me.nudRxPwr3.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.nudRxPwr3.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
-        Me.nudRxPwr3.Location = New System.Drawing.Point(467, 236)
-        Me.nudRxPwr3.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
-        Me.nudRxPwr3.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
-        Me.nudRxPwr3.Name = "nudRxPwr3"
-        Me.nudRxPwr3.Size = New System.Drawing.Size(67, 29)
-        Me.nudRxPwr3.TabIndex = 109
-        Me.nudRxPwr3.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.nudRxPwr3.Value = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr3.DecimalPlaces = 1
+        Me.nudTxPwr3.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.nudTxPwr3.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
+        Me.nudTxPwr3.Location = New System.Drawing.Point(467, 236)
+        Me.nudTxPwr3.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
+        Me.nudTxPwr3.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr3.Name = "nudTxPwr3"
+        Me.nudTxPwr3.Size = New System.Drawing.Size(67, 29)
+        Me.nudTxPwr3.TabIndex = 109
+        Me.nudTxPwr3.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.nudTxPwr3.Value = New Decimal(New Integer() {12, 0, 0, 0})
         '
         'nudRxSensitivty3
         '
@@ -523,19 +523,19 @@ Partial Class frmOptions
         Me.Label6.TabIndex = 106
         Me.Label6.Text = "Antenna 2 "
         '
-        'nudRxPwr2
+        'nudTxPwr2
         '
-        Me.nudRxPwr2.DecimalPlaces = 1
-        Me.nudRxPwr2.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.nudRxPwr2.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
-        Me.nudRxPwr2.Location = New System.Drawing.Point(467, 198)
-        Me.nudRxPwr2.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
-        Me.nudRxPwr2.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
-        Me.nudRxPwr2.Name = "nudRxPwr2"
-        Me.nudRxPwr2.Size = New System.Drawing.Size(67, 29)
-        Me.nudRxPwr2.TabIndex = 105
-        Me.nudRxPwr2.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.nudRxPwr2.Value = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr2.DecimalPlaces = 1
+        Me.nudTxPwr2.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.nudTxPwr2.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
+        Me.nudTxPwr2.Location = New System.Drawing.Point(467, 198)
+        Me.nudTxPwr2.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
+        Me.nudTxPwr2.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr2.Name = "nudTxPwr2"
+        Me.nudTxPwr2.Size = New System.Drawing.Size(67, 29)
+        Me.nudTxPwr2.TabIndex = 105
+        Me.nudTxPwr2.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.nudTxPwr2.Value = New Decimal(New Integer() {12, 0, 0, 0})
         '
         'nudRxSensitivty2
         '
@@ -604,19 +604,19 @@ Partial Class frmOptions
         Me.nudRFIDScanTimeOut.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         Me.nudRFIDScanTimeOut.Value = New Decimal(New Integer() {15, 0, 0, 0})
         '
-        'nudRxPwr1
+        'nudTxPwr1
         '
-        Me.nudRxPwr1.DecimalPlaces = 1
-        Me.nudRxPwr1.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.nudRxPwr1.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
-        Me.nudRxPwr1.Location = New System.Drawing.Point(467, 158)
-        Me.nudRxPwr1.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
-        Me.nudRxPwr1.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
-        Me.nudRxPwr1.Name = "nudRxPwr1"
-        Me.nudRxPwr1.Size = New System.Drawing.Size(67, 29)
-        Me.nudRxPwr1.TabIndex = 98
-        Me.nudRxPwr1.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.nudRxPwr1.Value = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr1.DecimalPlaces = 1
+        Me.nudTxPwr1.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.nudTxPwr1.Increment = New Decimal(New Integer() {5, 0, 0, 65536})
+        Me.nudTxPwr1.Location = New System.Drawing.Point(467, 158)
+        Me.nudTxPwr1.Maximum = New Decimal(New Integer() {32, 0, 0, 0})
+        Me.nudTxPwr1.Minimum = New Decimal(New Integer() {12, 0, 0, 0})
+        Me.nudTxPwr1.Name = "nudTxPwr1"
+        Me.nudTxPwr1.Size = New System.Drawing.Size(67, 29)
+        Me.nudTxPwr1.TabIndex = 98
+        Me.nudTxPwr1.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        Me.nudTxPwr1.Value = New Decimal(New Integer() {12, 0, 0, 0})
         '
         'nudRxSensitivty1
         '
@@ -1054,15 +1054,15 @@ Partial Class frmOptions
         Me.tbcPanels.ResumeLayout(False)
         Me.tabGeneral.ResumeLayout(False)
         Me.tabGeneral.PerformLayout()
-        CType(Me.nudRxPwr4, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.nudTxPwr4, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudRxSensitivty4, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.nudRxPwr3, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.nudTxPwr3, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudRxSensitivty3, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.nudRxPwr2, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.nudTxPwr2, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudRxSensitivty2, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudMsgTimeOut, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudRFIDScanTimeOut, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.nudRxPwr1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.nudTxPwr1, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.nudRxSensitivty1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.tabComponets.ResumeLayout(False)
         Me.tabComponets.PerformLayout()
@@ -1131,7 +1131,7 @@ Partial Class frmOptions
     Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
     Friend WithEvents oskbOptions As RenleTro.OnScreenKeyboardButton
     Friend WithEvents nudRFIDScanTimeOut As System.Windows.Forms.NumericUpDown
-    Friend WithEvents nudRxPwr1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudTxPwr1 As System.Windows.Forms.NumericUpDown
     Friend WithEvents nudRxSensitivty1 As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents Label11 As System.Windows.Forms.Label
@@ -1144,15 +1144,15 @@ Partial Class frmOptions
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents ckAnt4Enabled As System.Windows.Forms.CheckBox
     Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents nudRxPwr4 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudTxPwr4 As System.Windows.Forms.NumericUpDown
     Friend WithEvents nudRxSensitivty4 As System.Windows.Forms.NumericUpDown
     Friend WithEvents ckAnt3Enabled As System.Windows.Forms.CheckBox
     Friend WithEvents Label10 As System.Windows.Forms.Label
-    Friend WithEvents nudRxPwr3 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudTxPwr3 As System.Windows.Forms.NumericUpDown
     Friend WithEvents nudRxSensitivty3 As System.Windows.Forms.NumericUpDown
     Friend WithEvents ckAnt2Enabled As System.Windows.Forms.CheckBox
     Friend WithEvents Label6 As System.Windows.Forms.Label
-    Friend WithEvents nudRxPwr2 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents nudTxPwr2 As System.Windows.Forms.NumericUpDown
     Friend WithEvents nudRxSensitivty2 As System.Windows.Forms.NumericUpDown
     Friend WithEvents ckAnt1Enabled As System.Windows.Forms.CheckBox
     Friend WithEvents cboLine As System.Windows.Forms.ComboBox

@@ -98,19 +98,19 @@ Public Class frmOptions
 
         ckAnt1Enabled.Checked = App.Configuration.Ant1Enabled
         nudRxSensitivty1.Value = App.Configuration.Ant1RxSens_dBm
-        nudRxPwr1.Value = App.Configuration.Ant1TxPower_dBm
+        nudTxPwr1.Value = App.Configuration.Ant1TxPower_dBm
 
         ckAnt2Enabled.Checked = App.Configuration.Ant2Enabled
         nudRxSensitivty2.Value = App.Configuration.Ant2RxSens_dBm
-        nudRxPwr2.Value = App.Configuration.Ant2TxPower_dBm
+        nudTxPwr2.Value = App.Configuration.Ant2TxPower_dBm
 
         ckAnt3Enabled.Checked = App.Configuration.Ant3Enabled
         nudRxSensitivty3.Value = App.Configuration.Ant3RxSens_dBm
-        nudRxPwr3.Value = App.Configuration.Ant3TxPower_dBm
+        nudTxPwr3.Value = App.Configuration.Ant3TxPower_dBm
 
         ckAnt4Enabled.Checked = App.Configuration.Ant4Enabled
         nudRxSensitivty4.Value = App.Configuration.Ant4RxSens_dBm
-        nudRxPwr4.Value = App.Configuration.Ant4TxPower_dBm
+        nudTxPwr4.Value = App.Configuration.Ant4TxPower_dBm
 
         nudMsgTimeOut.Value = App.Configuration.MessageTimeOut_Seconds
 
@@ -148,19 +148,19 @@ Public Class frmOptions
             App.Configuration.Ant1RxSens_dBm = CInt(Me.nudRxSensitivty1.Value)
             ' TX power steps by 0.5 with one decimal place, so it is kept as a Double (for example
             ' 12.5). Sensitivity has no decimals and is saved as an integer.
-            App.Configuration.Ant1TxPower_dBm = CDbl(Me.nudRxPwr1.Value)
+            App.Configuration.Ant1TxPower_dBm = CDbl(Me.nudTxPwr1.Value)
 
             App.Configuration.Ant2Enabled = Me.ckAnt2Enabled.Checked
             App.Configuration.Ant2RxSens_dBm = CInt(Me.nudRxSensitivty2.Value)
-            App.Configuration.Ant2TxPower_dBm = CDbl(Me.nudRxPwr2.Value)
+            App.Configuration.Ant2TxPower_dBm = CDbl(Me.nudTxPwr2.Value)
 
             App.Configuration.Ant3Enabled = Me.ckAnt3Enabled.Checked
             App.Configuration.Ant3RxSens_dBm = CInt(Me.nudRxSensitivty3.Value)
-            App.Configuration.Ant3TxPower_dBm = CDbl(Me.nudRxPwr3.Value)
+            App.Configuration.Ant3TxPower_dBm = CDbl(Me.nudTxPwr3.Value)
 
             App.Configuration.Ant4Enabled = Me.ckAnt4Enabled.Checked
             App.Configuration.Ant4RxSens_dBm = CInt(Me.nudRxSensitivty4.Value)
-            App.Configuration.Ant4TxPower_dBm = CDbl(Me.nudRxPwr4.Value)
+            App.Configuration.Ant4TxPower_dBm = CDbl(Me.nudTxPwr4.Value)
 
             App.Configuration.MessageTimeOut_Seconds = CInt(Me.nudMsgTimeOut.Value)
 
