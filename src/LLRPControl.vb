@@ -907,13 +907,11 @@ Public Class LLRPControl
     ''' </summary>
     Public Overloads Sub SetAntennaConfiguration(AntennaId As Integer, Enabled As Boolean, TxPower_dBm As Double, RxSensitivity_dBm As Integer)
 
-        Dim AntIdUshort = AntennaId
-
         If mAntennaConfig.ContainsKey(AntennaId) Then
 
             ' THe antenna control *DOES* exist. Modify it.
             Dim Ctrl As AntennaConfig = mAntennaConfig(AntennaId)
-            Ctrl.AntennaId = CUShort(AntIdUshort)
+            Ctrl.AntennaId = CUShort(AntennaId)
             Ctrl.Enabled = Enabled
             Ctrl.TxPower_dBm = TxPower_dBm
             Ctrl.RxSens_dBm = RxSensitivity_dBm
@@ -1656,7 +1654,7 @@ Public Class LLRPControl
         If mLLRPComm.GetReaderConfig(GetReaderConfigRequestedData.Identification,
                                      parameters, 0, 0, 0) Then
             For Each p As Parameter In parameters
-                Dim t As ParameterType = CType(p.Type, ParameterType)
+                Dim t As ParameterType = p.Type
                 If t = ParameterType.Identification Then
                     Dim id As Identification = DirectCast(p, Identification)
 
@@ -2100,7 +2098,7 @@ Public Class LLRPControl
         InvCommand.SubParameters.Add(New C1G2RFControl(CType(Config.ReaderMode, UShort), 0))
 
         ' Add a Singulation Control parameter
-        InvCommand.SubParameters.Add(New C1G2SingulationControl(CType(Config.Session, Byte), CUShort(50), 0))
+        InvCommand.SubParameters.Add(New C1G2SingulationControl(CType(Config.Session, Byte), 50, 0))
 
         ' Add Impinj Inventory Search Mode 
         Select Case Config.SearchMode
@@ -2195,18 +2193,18 @@ Public Class LLRPControl
         BoundarySpec.ROSpecStopTrigger = New ROSpecStopTrigger(ROSpecStopTriggerType.Null, 0)
 
         ' Create a Tag Inventory Spec (AISpec) with inventory stop trigger on timeout
-        Dim AIStopTrigger As New AISpecStopTrigger(AISpecStopTriggerType.Duration, CType(5000, UInteger))
+        Dim AIStopTrigger As New AISpecStopTrigger(AISpecStopTriggerType.Duration, 5000)
 
         ' Create the default inventory settings command
         Dim InvCommand As New C1G2InventoryCommand(False)
 
         ' Add the default inventory settings
         ' Add a RF Control parameter
-        InvCommand.SubParameters.Add(New C1G2RFControl(CUShort(1000), 0))
+        InvCommand.SubParameters.Add(New C1G2RFControl(1000, 0))
 
         ' Add a Singulation Control parameter
         InvCommand.SubParameters.Add(New C1G2SingulationControl(0,
-                                                                CUShort(25),
+                                                                25,
                                                                 0))
 
         ' Add Impinj Inventory Search Mode 
@@ -2262,7 +2260,7 @@ Public Class LLRPControl
 
         ' In LLRP, N = 0 sets no limit on the tag count, so this spec reports once per AISpec, at
         ' the end of each 5000 ms round.
-        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, CUShort(0))
+        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 0)
         ROReportSpecX.SubParameters.Add(ReportSelector)
         ROReportSpecX.SubParameters.Add(ImpinjSelector)
 
@@ -2292,18 +2290,18 @@ Public Class LLRPControl
         BoundarySpec.ROSpecStopTrigger = New ROSpecStopTrigger(ROSpecStopTriggerType.Null, 0)
 
         ' Create a Tag Inventory Spec (AISpec) with inventory stop trigger on timeout
-        Dim AIStopTrigger As New AISpecStopTrigger(AISpecStopTriggerType.Duration, CType(5000, UInteger))
+        Dim AIStopTrigger As New AISpecStopTrigger(AISpecStopTriggerType.Duration, 5000)
 
         ' Create the default inventory settings command
         Dim InvCommand As New C1G2InventoryCommand(False)
 
         ' Add the default inventory settings
         ' Add a RF Control parameter
-        InvCommand.SubParameters.Add(New C1G2RFControl(CUShort(1000), 0))
+        InvCommand.SubParameters.Add(New C1G2RFControl(1000, 0))
 
         ' Add a Singulation Control parameter
         InvCommand.SubParameters.Add(New C1G2SingulationControl(0,
-                                                                CUShort(25),
+                                                                25,
                                                                 0))
 
         ' Add Impinj Inventory Search Mode 
@@ -2354,7 +2352,7 @@ Public Class LLRPControl
         ' N = 2 sends a report as soon as two tag entries are held, and otherwise when the 5000 ms
         ' AISpec ends. A second tag therefore shows up early as a multi-tag report, while a lone
         ' tag is reported at the end of the AISpec.
-        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, CUShort(2))
+        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 2)
         ROReportSpecX.SubParameters.Add(ReportSelector)
         ROReportSpecX.SubParameters.Add(ImpinjSelector)
 
@@ -2387,18 +2385,18 @@ Public Class LLRPControl
         BoundarySpec.ROSpecStopTrigger = New ROSpecStopTrigger(ROSpecStopTriggerType.Duration, 5000)
 
         ' Create a Tag Inventory Spec (AISpec) with inventory stop trigger on timeout
-        Dim AIStopTrigger As New AISpecStopTrigger(AISpecStopTriggerType.Duration, CType(50, UInteger))
+        Dim AIStopTrigger As New AISpecStopTrigger(AISpecStopTriggerType.Duration, 50)
 
         ' Create the default inventory settings command
         Dim InvCommand As New C1G2InventoryCommand(False)
 
         ' Add the default inventory settings
         ' Add a RF Control parameter
-        InvCommand.SubParameters.Add(New C1G2RFControl(CUShort(1000), 0))
+        InvCommand.SubParameters.Add(New C1G2RFControl(1000, 0))
 
         ' Add a Singulation Control parameter
         InvCommand.SubParameters.Add(New C1G2SingulationControl(0,
-                                                                CUShort(25),
+                                                                25,
                                                                 0))
 
         ' Add Impinj Inventory Search Mode 
@@ -2446,7 +2444,7 @@ Public Class LLRPControl
         Dim ImpinjSelector As New ImpinjTagReportContentSelector()
         ImpinjSelector.SubParameters.Add(New ImpinjEnableSerializedTID(ImpinjSerializedTIDMode.Enabled))
 
-        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, CUShort(1))
+        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 1)
         ROReportSpecX.SubParameters.Add(ReportSelector)
         ROReportSpecX.SubParameters.Add(ImpinjSelector)
 
@@ -2496,7 +2494,7 @@ Public Class LLRPControl
 
         ' Initialize all the members to 0xFF.  This tells the LLRP (and the reader)
         ' that all the bits in the array are "This bit matters".
-        For nDx As Integer = 0 To CInt(TIDMask.Length - 1)
+        For nDx As Integer = 0 To TIDMask.Length - 1
             TIDMask(nDx) = &HFF
         Next
 
@@ -2604,7 +2602,7 @@ Public Class LLRPControl
                 ' Loop throug the sub-parameters found in the collection
                 For Each TagParam As Parameter In Report.SubParameters
 
-                    Select Case CType(TagParam.Type, ParameterType)
+                    Select Case TagParam.Type
 
                         Case ParameterType.AntennaID
                             ' Antenna ID

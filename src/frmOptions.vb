@@ -65,10 +65,10 @@ Public Class frmOptions
                 Me.txtNewPassword1.Text = Nothing
                 Me.txtNewPassword2.Text = Nothing
             Else
-                Windows.Forms.BigMessageBox.Show("The password entered for confirmation does not match the new password. Could not set new password.", "Security", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+                Windows.Forms.BigMessageBox.Show("The password entered for confirmation does not match the new password. Could not set new password.", "Security", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, 0)
             End If
         Else
-            Windows.Forms.BigMessageBox.Show("The password entered is incorrect. Could not set new password.", "Security", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+            Windows.Forms.BigMessageBox.Show("The password entered is incorrect. Could not set new password.", "Security", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, 0)
         End If
     End Sub
 
@@ -125,7 +125,7 @@ Public Class frmOptions
 
     Private Function ValidateData() As Boolean
         If Not Me.mValidator.IsControlValid(Me.txtCoreEndPointName) Then
-            Windows.Forms.BigMessageBox.Show("The Core Endpoint Name can not be blank", "Invalid Entry", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+            Windows.Forms.BigMessageBox.Show("The Core Endpoint Name can not be blank", "Invalid Entry", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, 0)
 
             'Select the tab control
             Me.tbcPanels.SelectedTab = Me.tbcPanels.TabPages("tabComponets")
@@ -176,7 +176,7 @@ Public Class frmOptions
             AppLogger.LogMsg(LogLevel.ERR, "Error while trying to save options.", ex.Message & vbCrLf & ex.ToString)
 
             'While saving the data, continue anyways, no need to fail.
-            Windows.Forms.BigMessageBox.Show("Unable to save options." & vbCrLf & "The error message returned was: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, CType(0, MessageBoxOptions))
+            Windows.Forms.BigMessageBox.Show("Unable to save options." & vbCrLf & "The error message returned was: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, 0)
         End Try
 
     End Sub
