@@ -1724,9 +1724,9 @@ Public Class LLRPControl
                                 u = DirectCast(sp2, UHFBandCapabilities)
                                 For Each subparam In u.SubParameters
                                     If subparam.Type = ParameterType.TransmitPowerLevelTableEntry Then
-                                        Dim eh As TransmitPowerLevelTableEntry
-                                        eh = DirectCast(subparam, TransmitPowerLevelTableEntry)
-                                        mTxPowerList.Add(eh.Index, eh.TransmitPowerValue)
+                                        Dim PowerEntry As TransmitPowerLevelTableEntry
+                                        PowerEntry = DirectCast(subparam, TransmitPowerLevelTableEntry)
+                                        mTxPowerList.Add(PowerEntry.Index, PowerEntry.TransmitPowerValue)
                                     End If
                                 Next
                             End If
@@ -1810,12 +1810,12 @@ Public Class LLRPControl
         sc.SubParameters.Add(rens)
         sc.SubParameters.Add(ac)
 
-        Dim CtrlX = New GPOWriteData(1, False)
-        Dim Ctrl2X = New GPOWriteData(2, False)
-        Dim Ctrl3X As New GPOWriteData(3, False)
-        sc.SubParameters.Add(CtrlX)
-        sc.SubParameters.Add(Ctrl2X)
-        sc.SubParameters.Add(Ctrl3X)
+        Dim GPO1Data = New GPOWriteData(1, False)
+        Dim GPO2Data = New GPOWriteData(2, False)
+        Dim GPO3Data As New GPOWriteData(3, False)
+        sc.SubParameters.Add(GPO1Data)
+        sc.SubParameters.Add(GPO2Data)
+        sc.SubParameters.Add(GPO3Data)
 
 
         ' Default result is Nothing
@@ -2161,9 +2161,9 @@ Public Class LLRPControl
         ImpinjSelector.SubParameters.Add(New ImpinjEnableSerializedTID(ImpinjSerializedTIDMode.Enabled))
 
         ' The ROReportSpec is responsible for the memory bank to be reported.
-        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_ROSpec, 1)
-        ROReportSpecX.SubParameters.Add(ReportSelector)
-        ROReportSpecX.SubParameters.Add(ImpinjSelector)
+        Dim ReportSpec = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_ROSpec, 1)
+        ReportSpec.SubParameters.Add(ReportSelector)
+        ReportSpec.SubParameters.Add(ImpinjSelector)
 
         ' Create the ROSpec
         Dim NewROSpec = New ROSpec(ROSPEC_ID,
@@ -2171,7 +2171,7 @@ Public Class LLRPControl
                                 ROSpecState.Disabled)
         NewROSpec.SubParameters.Add(BoundarySpec)
         NewROSpec.SubParameters.Add(InvSpec)
-        NewROSpec.SubParameters.Add(ROReportSpecX)
+        NewROSpec.SubParameters.Add(ReportSpec)
 
         Return NewROSpec
 
@@ -2260,18 +2260,18 @@ Public Class LLRPControl
 
         ' In LLRP, N = 0 sets no limit on the tag count, so this spec reports once per AISpec, at
         ' the end of each 5000 ms round.
-        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 0)
-        ROReportSpecX.SubParameters.Add(ReportSelector)
-        ROReportSpecX.SubParameters.Add(ImpinjSelector)
+        Dim ReportSpec = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 0)
+        ReportSpec.SubParameters.Add(ReportSelector)
+        ReportSpec.SubParameters.Add(ImpinjSelector)
 
-        Dim Rro = New ROSpec(ROSPEC_IDW,
+        Dim NewROSpec = New ROSpec(ROSPEC_IDW,
               0,
               ROSpecState.Disabled)
-        Rro.SubParameters.Add(BoundarySpec)
-        Rro.SubParameters.Add(InvSpec)
-        Rro.SubParameters.Add(ROReportSpecX)
+        NewROSpec.SubParameters.Add(BoundarySpec)
+        NewROSpec.SubParameters.Add(InvSpec)
+        NewROSpec.SubParameters.Add(ReportSpec)
 
-        Return Rro
+        Return NewROSpec
     End Function
 
     ''' <summary>
@@ -2352,18 +2352,18 @@ Public Class LLRPControl
         ' N = 2 sends a report as soon as two tag entries are held, and otherwise when the 5000 ms
         ' AISpec ends. A second tag therefore shows up early as a multi-tag report, while a lone
         ' tag is reported at the end of the AISpec.
-        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 2)
-        ROReportSpecX.SubParameters.Add(ReportSelector)
-        ROReportSpecX.SubParameters.Add(ImpinjSelector)
+        Dim ReportSpec = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 2)
+        ReportSpec.SubParameters.Add(ReportSelector)
+        ReportSpec.SubParameters.Add(ImpinjSelector)
 
-        Dim Rro = New ROSpec(ROSPEC_IDW,
+        Dim NewROSpec = New ROSpec(ROSPEC_IDW,
               0,
               ROSpecState.Disabled)
-        Rro.SubParameters.Add(BoundarySpec)
-        Rro.SubParameters.Add(InvSpec)
-        Rro.SubParameters.Add(ROReportSpecX)
+        NewROSpec.SubParameters.Add(BoundarySpec)
+        NewROSpec.SubParameters.Add(InvSpec)
+        NewROSpec.SubParameters.Add(ReportSpec)
 
-        Return Rro
+        Return NewROSpec
     End Function
 
     ''' <summary>
@@ -2444,19 +2444,19 @@ Public Class LLRPControl
         Dim ImpinjSelector As New ImpinjTagReportContentSelector()
         ImpinjSelector.SubParameters.Add(New ImpinjEnableSerializedTID(ImpinjSerializedTIDMode.Enabled))
 
-        Dim ROReportSpecX = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 1)
-        ROReportSpecX.SubParameters.Add(ReportSelector)
-        ROReportSpecX.SubParameters.Add(ImpinjSelector)
+        Dim ReportSpec = New ROReportSpec(ROReportTriggerType.Upon_N_Tags_Or_End_Of_AISpec, 1)
+        ReportSpec.SubParameters.Add(ReportSelector)
+        ReportSpec.SubParameters.Add(ImpinjSelector)
 
-        Dim Rro = New ROSpec(ROSPEC_ID,
+        Dim NewROSpec = New ROSpec(ROSPEC_ID,
               0,
               ROSpecState.Disabled)
-        Rro.SubParameters.Add(BoundarySpec)
-        Rro.SubParameters.Add(InvSpec)
-        Rro.SubParameters.Add(New ImpinjLoopSpec(0))
-        Rro.SubParameters.Add(ROReportSpecX)
+        NewROSpec.SubParameters.Add(BoundarySpec)
+        NewROSpec.SubParameters.Add(InvSpec)
+        NewROSpec.SubParameters.Add(New ImpinjLoopSpec(0))
+        NewROSpec.SubParameters.Add(ReportSpec)
 
-        Return Rro
+        Return NewROSpec
     End Function
 
     ''' <summary>

@@ -286,14 +286,14 @@ Public Class frmMain
 
     Private Sub mnuOptions_Menu(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOptions.Click
         Try
-            Dim x As Boolean
+            Dim PasswordOK As Boolean
             Dim Cancelled As Boolean = False
 
-            x = CheckPasswordEntry(App.Configuration.InstalledResourceCode, Cancelled)
+            PasswordOK = CheckPasswordEntry(App.Configuration.InstalledResourceCode, Cancelled)
 
-            If x Then
-                Dim AllowFullEdit As Boolean = Not x
-                Using frmOpt As New frmOptions(AllowFullEdit)
+            If PasswordOK Then
+                Dim ViewOnly As Boolean = Not PasswordOK
+                Using frmOpt As New frmOptions(ViewOnly)
                     frmOpt.ShowDialog()
                 End Using
 
@@ -362,62 +362,62 @@ Public Class frmMain
         mRFIDCtrl = New LLRPControl(App.Configuration.Impinj_Reader_Address)
 
         'Start ImpinJ Reader
-        Dim X As New LLRPControl.RFIDMode
+        Dim Mode As New LLRPControl.RFIDMode
 
         Select Case App.Configuration.RFID_ReaderMode
             Case "Max Throughput"
 
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.MaxThroughput
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.MaxThroughput
             Case "Hybrid Mode"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.HybridMode
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.HybridMode
             Case "Dense Reader M4"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.DenseReader_M4
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.DenseReader_M4
             Case "Dense Reader M8"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.DenseReader_M8
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.DenseReader_M8
             Case "Max Miller"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.MaxMiller
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.MaxMiller
             Case "AutoSet"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet
             Case "AutoSet Static"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Statid
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Statid
             Case "AutoSet Static Fast"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Static_Fast
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Static_Fast
             Case "AutoSet Static DRM"
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Static_DRM
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet_Static_DRM
             Case Else
                 'TAR 10489 Since autoset is default for llrp control, use it as a default here too.
-                X.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet
+                Mode.ReaderMode = LLRPControl.RFIDMode.RFIDModeIdentifier.AutoSet
         End Select
 
         Select Case App.Configuration.RFID_SearchMode
             Case "Reader Selected"
-                X.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Reader_Selected
+                Mode.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Reader_Selected
             Case "Single Target"
-                X.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Single_Target
+                Mode.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Single_Target
             Case "Dual Target"
-                X.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Dual_Target
+                Mode.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Dual_Target
             Case "Single Target With Suppression"
-                X.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Single_Target_With_Suppression
+                Mode.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Single_Target_With_Suppression
             Case Else
-                X.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Single_Target
+                Mode.SearchMode = LLRPControl.RFIDMode.RFIDSearchMode.Single_Target
         End Select
 
         Select Case App.Configuration.RFID_Session
             Case "Session 0"
-                X.Session = LLRPControl.RFIDMode.RFIDSession.Session0
+                Mode.Session = LLRPControl.RFIDMode.RFIDSession.Session0
             Case "Session 1"
-                X.Session = LLRPControl.RFIDMode.RFIDSession.Session1
+                Mode.Session = LLRPControl.RFIDMode.RFIDSession.Session1
             Case "Session 2"
-                X.Session = LLRPControl.RFIDMode.RFIDSession.Session2
+                Mode.Session = LLRPControl.RFIDMode.RFIDSession.Session2
             Case "Session 3"
-                X.Session = LLRPControl.RFIDMode.RFIDSession.Session3
+                Mode.Session = LLRPControl.RFIDMode.RFIDSession.Session3
             Case Else
-                X.Session = LLRPControl.RFIDMode.RFIDSession.Session1
+                Mode.Session = LLRPControl.RFIDMode.RFIDSession.Session1
 
         End Select
 
         'Set the reader to the Options specified for the project.
-        mRFIDCtrl.SetRFIDConfig(X.ReaderMode, X.Session, X.SearchMode)
+        mRFIDCtrl.SetRFIDConfig(Mode.ReaderMode, Mode.Session, Mode.SearchMode)
 
         AddHandler mRFIDCtrl.ConnectionStatusChanged, AddressOf mRFIDCtrl_ConnectionStatusChanged
         AddHandler mRFIDCtrl.StatusChange, AddressOf mRFIDCtrl_StateChange
