@@ -1788,7 +1788,7 @@ Public Class LLRPControl
         ' Create a default C1G2 Inventory Command
         Dim c1g2IC As New C1G2InventoryCommand(False)
         ' Create a RF Control parameter 
-        c1g2IC.SubParameters.Add(New C1G2RFControl(1000, 0)) ' Mode Index 1000 is for Autoset
+        c1g2IC.SubParameters.Add(New C1G2RFControl(RFIDMode.RFIDModeIdentifier.AutoSet, 0))
         ' Create a Singulation control Parameter
         c1g2IC.SubParameters.Add(New C1G2SingulationControl(0, 36, 0))
         ' Add Impinj Inventory Search Mode 
@@ -2200,7 +2200,7 @@ Public Class LLRPControl
 
         ' Add the default inventory settings
         ' Add a RF Control parameter
-        InvCommand.SubParameters.Add(New C1G2RFControl(1000, 0))
+        InvCommand.SubParameters.Add(New C1G2RFControl(RFIDMode.RFIDModeIdentifier.AutoSet, 0))
 
         ' Add a Singulation Control parameter
         InvCommand.SubParameters.Add(New C1G2SingulationControl(0,
@@ -2297,7 +2297,7 @@ Public Class LLRPControl
 
         ' Add the default inventory settings
         ' Add a RF Control parameter
-        InvCommand.SubParameters.Add(New C1G2RFControl(1000, 0))
+        InvCommand.SubParameters.Add(New C1G2RFControl(RFIDMode.RFIDModeIdentifier.AutoSet, 0))
 
         ' Add a Singulation Control parameter
         InvCommand.SubParameters.Add(New C1G2SingulationControl(0,
@@ -2392,7 +2392,7 @@ Public Class LLRPControl
 
         ' Add the default inventory settings
         ' Add a RF Control parameter
-        InvCommand.SubParameters.Add(New C1G2RFControl(1000, 0))
+        InvCommand.SubParameters.Add(New C1G2RFControl(RFIDMode.RFIDModeIdentifier.AutoSet, 0))
 
         ' Add a Singulation Control parameter
         InvCommand.SubParameters.Add(New C1G2SingulationControl(0,
